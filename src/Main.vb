@@ -277,6 +277,7 @@ Friend Class Main
 					"            End If" & vbCrLf & _
 					"   " & vbCrLf & _
 					"            '日付コースから開催日程を取得しファイルを作成" & vbCrLf & _
+					"            outfilename = """"" & vbCrLf & _
 					"            For Each tag2 In objIe2.document.getElementsByTagName(""h2"")" & vbCrLf & _
 					"            '速度が落ちた時の判定追加" & vbCrLf & _
 					"               ' Debug.Print tag2.innerText, strMkDate" & vbCrLf & _
@@ -319,7 +320,7 @@ Friend Class Main
 					"            Next" & vbCrLf & _
 					"   " & vbCrLf & _
 					"	''日付矛盾の場合" & vbCrLf & _
-					"	If DateDiff(""d"",strMkDate,FormatDateTime(Now, 1)) > -3 Then" & vbCrLf & _
+					"	If DateDiff(""d"",strMkDate,FormatDateTime(Now, 1)) > -3 And outfilename <> """" Then" & vbCrLf & _
 					vbCrLf & _
 					"            ' rtn2 = URL_OPEN(objIe2, tag1.href)" & vbCrLf & _
 					"            For Each tag2 In objIe2.document.getElementsByTagName(""TABLE"")" & vbCrLf & _
@@ -403,7 +404,7 @@ Friend Class Main
 					"	End If" & vbCrLf & _
 					"'nowより3日猶予" & vbCrLf & _
 					"'msgbox DateDiff(""d"",strMkDate,FormatDateTime(Now, 1))" & vbCrLf & _
-					"	If DateDiff(""d"",strMkDate,FormatDateTime(Now, 1)) > -3 Then" & vbCrLf & _
+					"	If DateDiff(""d"",strMkDate,FormatDateTime(Now, 1)) > -3 And outfilename <> """" Then" & vbCrLf & _
 					"            If n > 0 Then" & vbCrLf & _
 					vbCrLf & _
 					vbCrLf & _
@@ -518,7 +519,7 @@ Friend Class Main
 					vbCrLf & _
 					" Set objFileSys = CreateObject(""Scripting.FileSystemObject"")" & vbCrLf & _
 					vbCrLf & _
-					" strScriptPath = objFileSys.GetAbsolutePathName(strScriptPath)" & vbCrLf & _
+					" strScriptPath = objFileSys.GetAbsolutePathName(exeFolderName)" & vbCrLf & _
 					"'msgbox strPath" & vbCrLf & _
 					" 'EXE化すると相対パスが取れなくなるので上記GetAbso-関数に変更" & vbCrLf & _
 					" 'strScriptPath = Replace(WScript.ScriptFullName,WScript.ScriptName,"""")" & vbCrLf & _
@@ -723,6 +724,7 @@ Friend Class Main
 					"Function URL_OPEN(ie, url, strKaiBK)" & vbCrLf & _
 					"   " & vbCrLf & _
 					"   Dim tag4" & vbCrLf & _
+					"   Dim lngTime    '読み込み待ちカウンタ" & vbCrLf & _
 					vbCrLf & _
 					"   URL_OPEN = False" & vbCrLf & _
 					"   " & vbCrLf & _
@@ -755,7 +757,6 @@ Friend Class Main
 					"            If InStr(1, tag4.innerText, strKaiBK) > 0 Then" & vbCrLf & _
 					"               " & vbCrLf & _
 					"               '読み込みが遅れて前頁を引き継いでしまった場合" & vbCrLf & _
-					"'               タイムカウント入れる" & vbCrLf & _
 					"               " & vbCrLf & _
 					"            Else" & vbCrLf & _
 					"               '次ページに移動していた" & vbCrLf & _
@@ -765,6 +766,10 @@ Friend Class Main
 					"            End If" & vbCrLf & _
 					"         Next" & vbCrLf & _
 					"'      End If" & vbCrLf & _
+					"      '約30秒待っても前頁のままなら諦める" & vbCrLf & _
+					"      lngTime = lngTime + 1" & vbCrLf & _
+					"      If lngTime > 100 Then Exit Do" & vbCrLf & _
+					"      WScript.Sleep 300" & vbCrLf & _
 					"   Loop" & vbCrLf & _
 					"   End If" & vbCrLf & _
 					vbCrLf & _
